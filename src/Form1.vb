@@ -214,7 +214,7 @@ Public Class Form1
                         If Not vscroll_flag Then
                             'no vscroll
                             cursor_position = cursor_position + 20
-                            If cursor_position > 40 Then cursor_position = cursor_position - 40
+                            If cursor_position > 39 Then cursor_position = cursor_position - 40
                         Else
                             'vscroll
                             If cursor_position < 20 Then
@@ -229,7 +229,7 @@ Public Class Form1
                         End If
                         MsgBox(cursor_position)
                     Case 13	'carriage return
-                        If cursor_position > 20 Then cursor_position = 20 Else cursor_position = 0
+                        If cursor_position >= 20 Then cursor_position = 20 Else cursor_position = 0
 
                     Case 16	'^x^ cursor positioning - 1
                         position_flag = True
@@ -242,7 +242,7 @@ Public Class Form1
 
                     Case 24	' E^ clears to end of line
                         j = 20
-                        If cursor_position > 20 Then j = 40
+                        If cursor_position >= 20 Then j = 40
                         For i = cursor_position + 1 To j
                             cd_data(i) = 0
                         Next
