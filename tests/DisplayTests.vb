@@ -138,6 +138,13 @@ Public Class DisplayTests
             Assert.Equal(20, f.cursor_position)
             Feed(f, "LMN" & ChrW(&H10) & ChrW(20) & ChrW(&H18))
             AssertLines(f, "", "")
+            ' line feed on line 2 wraps to line 1; its two MsgBox boxes are closed as they open
+            Using t As New Timer With {.Interval = 50}
+                AddHandler t.Tick, Sub() If Application.OpenForms.Count > 0 AndAlso Application.OpenForms(Application.OpenForms.Count - 1) IsNot f Then Application.OpenForms(Application.OpenForms.Count - 1).Close()
+                t.Start()
+                Feed(f, vbLf & "O")
+            End Using
+            AssertLines(f, "O", "")
         End Using
     End Sub
 
