@@ -70,7 +70,6 @@ Public Class Form1
     '**************************************************
     Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim i As Integer
         ' Layout sums: the side images are 54 wide at x=1 and x=745. The top and bottom strips are
         ' 256+256+178 wide, covering 55 to 745. The lines sit at y=37 and y=100, and 100+63 = 163
         ' is where the bottom strip starts.
@@ -163,7 +162,6 @@ Public Class Form1
 
         Dim lias() As Byte
         Dim liPtr As Integer
-        Dim lsBuf As String
 
         'Check for received characters on a comm event
         If (Mask And Rs232.EventMasks.EV_RXCHAR) > 0 Then
@@ -180,7 +178,7 @@ Public Class Form1
     ' process all non-data commands
     Private Sub feature(ByVal program_code As Integer)
 
-        Dim i, j, ctemp As Integer
+        Dim i, j As Integer
 
         Select Case model
 
@@ -368,7 +366,6 @@ Public Class Form1
 
     Public Sub got_char()	' Input Char and Input Position Combined
         Dim i As Integer
-        Dim first_char As Short, second_char As Short
 
         ' A byte after the model 0 positioning code 16 is taken as an absolute cursor (0-39) and
         ' never shown. An out-of-range byte still clears the flag and is dropped.
