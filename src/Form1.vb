@@ -151,14 +151,13 @@ Public Class Form1
 
     ''' <summary>
     ''' got_char keeps parser state between bytes, so the bytes must be fed one at a time and in
-    ''' order. The asserts require this to run on the UI thread, because the text boxes are updated
+    ''' order. The assert requires this to run on the UI thread, because the text boxes are updated
     ''' here.
     ''' </summary>
     Private Sub moRS232_CommEvent(ByVal source As Rs232, ByVal Mask As Rs232.EventMasks) Handles moRS232.CommEvent
         'Common code for both the subscribing thread and the polling thread  
 
         Debug.Assert(Not Me.InvokeRequired)
-        Debug.Assert(Not InvokeRequired)
 
         Dim lias() As Byte
         Dim liPtr As Integer
