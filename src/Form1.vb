@@ -429,8 +429,7 @@ Public Class Form1
 
                         cursor_position = 0
                         vscroll_flag = False
-                        ' hscroll_flag is an Integer, so False stores 0 here.
-                        hscroll_flag = False
+                        hscroll_flag = 0
                         escequal_flag = 0
 
                         display_it()
