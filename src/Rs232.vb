@@ -25,7 +25,7 @@ Public Class Rs232
 
     '***************************
     Public Sub Open()
-        moPort = New IO.Ports.SerialPort("COM" & Port, BaudRate, CType(Parity, IO.Ports.Parity), DataBit, CType(StopBit, IO.Ports.StopBits))
+        moPort = New IO.Ports.SerialPort("COM" & Port, BaudRate, Parity, DataBit, StopBit)
         moPort.ReadTimeout = Timeout
         moPort.Open()
     End Sub
