@@ -29,7 +29,10 @@ int ioctl(int fd, unsigned long request, ...)
         return -1;
     snprintf(link, sizeof link, "/proc/self/fd/%d", fd);
     len = readlink(link, path, sizeof path - 1);
-    if (len < 0 || strncmp(path, "/dev/pts/", 9) != 0)
+    if (len < 0)
+        return -1;
+    path[len] = '\0';
+    if (strncmp(path, "/dev/pts/", 9) != 0)
         return -1;
     if (request == TIOCMGET)
         *(int *)arg = 0;
